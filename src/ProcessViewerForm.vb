@@ -86,52 +86,53 @@ Partial Public Class ProcessViewerForm
         Dim CurThread As ListViewItem
         Dim prThread As ProcessThread
         ' This throws if the process has exited, and the exception goes to the caller's Catch.
-        Dim AllThreads As Process = Process.GetProcessById(ProcID)
-        Dim PrTime As TimeSpan
-        'The number of threads
-        Try
-            GroupBox1.Text = "Threads: " & AllThreads.Threads.Count().ToString()
-        Catch
-            ' On failure the group box keeps the previous count text.
-            Exit Sub
-        End Try
+        Using AllThreads As Process = Process.GetProcessById(ProcID)
+            Dim PrTime As TimeSpan
+            'The number of threads
+            Try
+                GroupBox1.Text = "Threads: " & AllThreads.Threads.Count().ToString()
+            Catch
+                ' On failure the group box keeps the previous count text.
+                Exit Sub
+            End Try
 
-        For Each prThread In AllThreads.Threads
-            CurThread = lvwThreads.Items.Add(prThread.Id.ToString())
-            Select Case prThread.ThreadState
-                Case ThreadState.Initialized
-                    CurThread.SubItems.Add("Initialized")
-                Case ThreadState.Ready
-                    CurThread.SubItems.Add("Ready")
-                Case ThreadState.Running
-                    CurThread.SubItems.Add("Running")
-                Case ThreadState.Standby
-                    CurThread.SubItems.Add("Standby")
-                Case ThreadState.Terminated
-                    CurThread.SubItems.Add("Terminated")
-                Case ThreadState.Transition
-                    CurThread.SubItems.Add("In Transition")
-                Case ThreadState.Unknown
-                    CurThread.SubItems.Add("Unkwown")
-                Case ThreadState.Wait
-                    CurThread.SubItems.Add("Waiting")
-            End Select
+            For Each prThread In AllThreads.Threads
+                CurThread = lvwThreads.Items.Add(prThread.Id.ToString())
+                Select Case prThread.ThreadState
+                    Case ThreadState.Initialized
+                        CurThread.SubItems.Add("Initialized")
+                    Case ThreadState.Ready
+                        CurThread.SubItems.Add("Ready")
+                    Case ThreadState.Running
+                        CurThread.SubItems.Add("Running")
+                    Case ThreadState.Standby
+                        CurThread.SubItems.Add("Standby")
+                    Case ThreadState.Terminated
+                        CurThread.SubItems.Add("Terminated")
+                    Case ThreadState.Transition
+                        CurThread.SubItems.Add("In Transition")
+                    Case ThreadState.Unknown
+                        CurThread.SubItems.Add("Unkwown")
+                    Case ThreadState.Wait
+                        CurThread.SubItems.Add("Waiting")
+                End Select
 
-            ' If the thread is waiting, find out why...
-            If prThread.ThreadState = ThreadState.Wait Then
-                ' WaitReason may only be read while the thread is waiting, or it throws.
-                CurThread.SubItems.Add(ListReason(prThread.WaitReason))
-            Else
-                CurThread.SubItems.Add("N/A")
-            End If
+                ' If the thread is waiting, find out why...
+                If prThread.ThreadState = ThreadState.Wait Then
+                    ' WaitReason may only be read while the thread is waiting, or it throws.
+                    CurThread.SubItems.Add(ListReason(prThread.WaitReason))
+                Else
+                    CurThread.SubItems.Add("N/A")
+                End If
 
-            ' An exception here is not caught locally. It ends the loop and leaves only the rows
-            ' added so far.
-            PrTime = prThread.TotalProcessorTime
-            CurThread.SubItems.Add(String.Format("{0:00}", Math.Floor(PrTime.TotalHours)) & _
-            ":" & String.Format("{0:00}", PrTime.Minutes) & _
-            ":" & String.Format("{0:00}", PrTime.Seconds))
-        Next
+                ' An exception here is not caught locally. It ends the loop and leaves only the rows
+                ' added so far.
+                PrTime = prThread.TotalProcessorTime
+                CurThread.SubItems.Add(String.Format("{0:00}", Math.Floor(PrTime.TotalHours)) & _
+                ":" & String.Format("{0:00}", PrTime.Minutes) & _
+                ":" & String.Format("{0:00}", PrTime.Seconds))
+            Next
+        End Using
     End Sub
 
     Private Function ListReason(ByVal WaitingReason As ThreadWaitReason) As String
