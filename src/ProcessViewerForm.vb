@@ -86,17 +86,17 @@ Partial Public Class ProcessViewerForm
         Dim CurThread As ListViewItem
         Dim prThread As ProcessThread
         ' This throws if the process has exited, and the exception goes to the caller's Catch.
-        Using AllThreads As Process = Process.GetProcessById(ProcID)
+        Using Proc As Process = Process.GetProcessById(ProcID)
             Dim PrTime As TimeSpan
             'The number of threads
             Try
-                GroupBox1.Text = "Threads: " & AllThreads.Threads.Count().ToString()
+                GroupBox1.Text = "Threads: " & Proc.Threads.Count().ToString()
             Catch
                 ' On failure the group box keeps the previous count text.
                 Exit Sub
             End Try
 
-            For Each prThread In AllThreads.Threads
+            For Each prThread In Proc.Threads
                 CurThread = lvwThreads.Items.Add(prThread.Id.ToString())
                 Select Case prThread.ThreadState
                     Case ThreadState.Initialized
